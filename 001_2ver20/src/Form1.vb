@@ -113,6 +113,228 @@ Public Class Form1
         Button8.Enabled = True
         Button9.Enabled = True
     End Sub
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '節点表示
+        If Not StartDrawing("節点", True) Then Exit Sub
+        Dim i As Integer
+        Dim TextH As Single = TextHeight()
+        For i = 1 To NP
+            If StopFlag = True Then Exit For
+            SetText(X(i), Y(i), "BL", TextH, i)
+        Next i
+    End Sub
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '要素表示
+        If Not StartDrawing("要素", True) Then Exit Sub
+        Dim L As Integer
+        Dim TextH As Single = TextHeight()
+        For L = 1 To NE
+            If StopFlag = True Then Exit For
+            SetLine(X(II(L)), Y(II(L)), X(JJ(L)), Y(JJ(L)))
+            SetText((X(II(L)) + X(JJ(L))) / 2, (Y(II(L)) + Y(JJ(L))) / 2, "MC", TextH, L)
+        Next L
+    End Sub
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '固定条件表示
+        If Not StartDrawing("境界", True) Then Exit Sub
+        Dim i, k As Integer
+        Dim TextH As Single = TextHeight()
+        For i = 1 To NB
+            If StopFlag = True Then Exit For
+            ' The second attribute gives the x, y and rotation flags as digits, e.g. "110".
+            k = 3 * IB(i)
+            SetMark1(X(IB(i)), Y(IB(i)), "0", "0", TextH, "固定", IB(i), CStr(IFIX(k - 2)) & IFIX(k - 1) & IFIX(k))
+        Next i
+    End Sub
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '荷重条件表示
+        If Not StartDrawing("荷重", True) Then Exit Sub
+        Dim i As Integer
+        Dim Px, Py As Single
+        Dim TextH As Single = TextHeight()
+        For i = 1 To NF
+            If StopFlag = True Then Exit For
+            ' The mark points along (Px, Py) and carries the force and the moment.
+            Px = TTF(3 * i - 2)
+            Py = TTF(3 * i - 1)
+            SetMark1(X(IIF(i)), Y(IIF(i)), "0", CSng(Math.Atan2(Py, Px) * 180 / Math.PI), TextH, "荷重", CSng(Math.Sqrt(Px * Px + Py * Py)), TTF(3 * i))
+        Next i
+    End Sub
+    ''' <summary>
+    ''' Adds Tᵀ·EK·T of each element into the global stiffness matrix, fixes the restrained
+    ''' equations and solves for TU. EF then holds the end forces in member axes, N, Q and M at end I
+    ''' and at end J, and SE the combined stress |N|/A + |M|/DZ at each end.
+    ''' </summary>
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '計算
+        RData()
+        Dim GK(N, N) As Single
+        Dim KT(6, 6) As Single
+        Dim ID(6) As Integer
+        Dim i, j, k, L, m As Integer
+        For L = 1 To NE
+            Matrix(L)
+            ElementEquations(L, ID)
+            For i = 1 To 6
+                For j = 1 To 6
+                    KT(i, j) = 0
+                    For k = 1 To 6
+                        KT(i, j) = KT(i, j) + EK(i, k) * T(k, j)
+                    Next k
+                Next j
+            Next i
+            For i = 1 To 6
+                For j = 1 To 6
+                    For k = 1 To 6
+                        GK(ID(i), ID(j)) = GK(ID(i), ID(j)) + T(k, i) * KT(k, j)
+                    Next k
+                Next j
+            Next i
+        Next L
+        For k = 1 To N
+            If IFIX(k) = 1 Then
+                For j = 1 To N
+                    GK(k, j) = 0
+                    GK(j, k) = 0
+                Next j
+                GK(k, k) = 1
+                TF(k) = 0
+            End If
+        Next k
+        LEQ(GK, TF, TU)
+        For L = 1 To NE
+            Matrix(L)
+            ElementEquations(L, ID)
+            For i = 1 To 6
+                EF(L, i) = 0
+                For j = 1 To 6
+                    For k = 1 To 6
+                        EF(L, i) = EF(L, i) + EK(i, j) * T(j, k) * TU(ID(k))
+                    Next k
+                Next j
+            Next i
+            m = MM(L)
+            SE(L, 1) = Math.Abs(EF(L, 1)) / AA(m) + Math.Abs(EF(L, 3)) / DZ(m)
+            SE(L, 2) = Math.Abs(EF(L, 4)) / AA(m) + Math.Abs(EF(L, 6)) / DZ(m)
+        Next L
+        Button1.Enabled = True
+        Button10.Enabled = True
+    End Sub
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '転送
+        Dim i, L As Integer
+        xlsheet = xlApp.Worksheets(1)
+        xlsheet.Cells(11, 5).Value = "変位X"
+        xlsheet.Cells(11, 6).Value = "変位Y"
+        xlsheet.Cells(11, 7).Value = "回転角"
+        For i = 1 To NP
+            xlsheet.Cells(i + 11, 5).Value = TU(3 * i - 2)
+            xlsheet.Cells(i + 11, 6).Value = TU(3 * i - 1)
+            xlsheet.Cells(i + 11, 7).Value = TU(3 * i)
+        Next i
+        xlsheet = xlApp.Worksheets(3)
+        Dim Headers() As String = {"N1", "Q1", "M1", "N2", "Q2", "M2", "応力I", "応力J"}
+        For i = 0 To 7
+            xlsheet.Cells(9, i + 5).Value = Headers(i)
+        Next i
+        For L = 1 To NE
+            For i = 1 To 6
+                xlsheet.Cells(L + 9, i + 4).Value = EF(L, i)
+            Next i
+            xlsheet.Cells(L + 9, 11).Value = SE(L, 1)
+            xlsheet.Cells(L + 9, 12).Value = SE(L, 2)
+        Next L
+    End Sub
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '高応力部表示
+        If Not StartDrawing("高応力", False) Then Exit Sub
+        Dim n As Integer = Val(TextBox2.Text)
+        Dim L, k As Integer
+        Dim SMax(NE - 1) As Single
+        Dim Order(NE - 1) As Integer
+        For L = 1 To NE
+            SMax(L - 1) = Math.Max(SE(L, 1), SE(L, 2))
+            Order(L - 1) = L
+        Next L
+        ' Ascending by the larger end stress, so the n highest are at the end.
+        Array.Sort(SMax, Order)
+        Dim SMin As Single = SMax(NE - 1)
+        For L = 1 To NE
+            SMin = Math.Min(SMin, Math.Min(SE(L, 1), SE(L, 2)))
+        Next L
+        Label17.Text = SMax(NE - 1) & "～" & SMin
+        Dim TextH As Single = TextHeight()
+        For k = 1 To Math.Min(n, NE)
+            If StopFlag = True Then Exit For
+            L = Order(NE - k)
+            SetLine(X(II(L)), Y(II(L)), X(JJ(L)), Y(JJ(L)))
+            SetText((X(II(L)) + X(JJ(L))) / 2, (Y(II(L)) + Y(JJ(L))) / 2, "MC", TextH, SMax(NE - k))
+        Next k
+    End Sub
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '変位図作図
+        If Not StartDrawing("変位", False) Then Exit Sub
+        Dim f As Single = Val(TextBox1.Text)
+        Dim L, NI, NJ As Integer
+        For L = 1 To NE
+            If StopFlag = True Then Exit For
+            NI = II(L)
+            NJ = JJ(L)
+            SetLine(X(NI) + f * TU(3 * NI - 2), Y(NI) + f * TU(3 * NI - 1), X(NJ) + f * TU(3 * NJ - 2), Y(NJ) + f * TU(3 * NJ - 1))
+        Next L
+    End Sub
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        '節点入力
+        StopFlag = False
+        AutoOpenchk()
+        If AcadHwnd = 0 Or StopFlag = True Then Exit Sub
+        EnumWindows(AddressOf GetChildHwnd, 0)
+        Ketasu = 4
+        ' A point already in the history is not read again.
+        GetHistory()
+        XP1 = History.LastIndexOf("X")
+        SendCommand("_id" + vbCr + vbNullChar)
+        StopFlag1 = False
+        myThread = New System.Threading.Thread(AddressOf PickPoints)
+        myThread.Start()
+        ProStop()
+    End Sub
+    ''' <summary>
+    ''' Finds AutoCAD with its command line at rest, reads the model when asked, and makes the layer
+    ''' current at elevation 0. False when AutoCAD is missing, busy or refuses.
+    ''' </summary>
+    Private Function StartDrawing(ByVal LayStr1 As String, ByVal ReadModel As Boolean) As Boolean
+        StopFlag = False
+        AutoOpenchk()
+        If AcadHwnd = 0 Or StopFlag = True Then Exit Function
+        If ReadModel Then RData()
+        SetLayer("M", LayStr1)
+        SetElev("0")
+        StartDrawing = Not StopFlag
+    End Function
+    ''' <summary>
+    ''' Text height and mark scale: one fortieth of the larger side of the nodes' bounding box.
+    ''' </summary>
+    Private Function TextHeight() As Single
+        Dim i As Integer
+        Dim XMin, XMax, YMin, YMax As Single
+        XMin = X(1) : XMax = X(1) : YMin = Y(1) : YMax = Y(1)
+        For i = 2 To NP
+            XMin = Math.Min(XMin, X(i)) : XMax = Math.Max(XMax, X(i))
+            YMin = Math.Min(YMin, Y(i)) : YMax = Math.Max(YMax, Y(i))
+        Next i
+        TextHeight = Math.Max(XMax - XMin, YMax - YMin) / 40
+    End Function
+    ''' <summary>
+    ''' The six equations of element L: node II's 3·II-2 to 3·II, then node JJ's.
+    ''' </summary>
+    Private Sub ElementEquations(ByVal L As Integer, ByVal ID() As Integer)
+        Dim i As Integer
+        For i = 1 To 3
+            ID(i) = 3 * II(L) - 3 + i
+            ID(i + 3) = 3 * JJ(L) - 3 + i
+        Next i
+    End Sub
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TextBox1.ImeMode = Windows.Forms.ImeMode.Alpha
         MessageBox.Show("ダイナミック入力機能のあるAutoCADは、これをOFFにしてください。", "確認")
@@ -262,6 +484,12 @@ Public Class Form1
         Command1 = "_ELEV" + vbCr + PoiZ1 + vbCr + "0.0" + vbCr + vbNullChar
         SendCommand(Command1)
     End Sub
+    Private Sub SetLine(ByVal PoiX1 As String, ByVal PoiY1 As String, ByVal PoiX2 As String, ByVal PoiY2 As String)
+        Dim Command1 As String
+        ' The empty answer after the second point ends LINE.
+        Command1 = "_LINE" + vbCr + PoiX1 + "," + PoiY1 + vbCr + PoiX2 + "," + PoiY2 + vbCr + vbCr + vbNullChar
+        SendCommand(Command1)
+    End Sub
     Private Sub SetText(ByVal PoiX1 As String, ByVal PoiY1 As String, ByVal TexIti1 As String, ByVal TextH1 As String, ByVal STR1 As String)
         Dim Command1 As String
         Select Case Radb
@@ -310,6 +538,14 @@ Public Class Form1
         History = Space(HisLength + 2)
         BB1 = SendMessage(ChildHwnd, WM_GETTEXT, Len(History), History)
     End Function
+    ''' <summary>
+    ''' Runs on myThread and touches no control: takes points until Form2's 終了 stops GetPoint.
+    ''' </summary>
+    Private Sub PickPoints()
+        Do
+            GetPoint(X1, Y1, Z1)
+        Loop Until StopFlag1
+    End Sub
     ''' <summary>
     ''' Polls the command history every 100 ms until a point is captured or StopFlag is set. On
     ''' capture the coordinates go into the active cell and the two cells to its right. The active
