@@ -204,12 +204,12 @@ Public Class Form1Tests
     Private Sub Open(ByVal nodes As Double()(), ByVal elements As Double()(), ByVal supports As Double()(), ByVal loads As Double()(), Optional ByVal activeRow As Integer = 0)
         Dim wb As New HSSFWorkbook()
         Dim sheets = {wb.CreateSheet("節点"), wb.CreateSheet("材料"), wb.CreateSheet("要素"), wb.CreateSheet("境界"), wb.CreateSheet("荷重")}
-        Fill(sheets(0), 10, {"節点"}, nodes)
-        Fill(sheets(1), 2, {"材料"}, {New Double() {1, 0, Material(0), Material(1), Material(2), Material(3)}})
+        Fill(sheets(0), 10, "節点", nodes)
+        Fill(sheets(1), 2, "材料", {New Double() {1, 0, Material(0), Material(1), Material(2), Material(3)}})
         sheets(1).GetRow(3).GetCell(1).SetCellValue("鋼")
-        Fill(sheets(2), 8, {"要素"}, elements)
-        Fill(sheets(3), 8, {"節点"}, supports)
-        Fill(sheets(4), 8, {"節点"}, loads)
+        Fill(sheets(2), 8, "要素", elements)
+        Fill(sheets(3), 8, "節点", supports)
+        Fill(sheets(4), 8, "節点", loads)
         sheets(0).SetActiveCell(activeRow, 1)
         Using stream As New FileStream(Book, FileMode.Create)
             wb.Write(stream)
@@ -224,8 +224,8 @@ Public Class Form1Tests
         Press("Button7")
     End Sub
 
-    Private Shared Sub Fill(ByVal sheet As NPOI.SS.UserModel.ISheet, ByVal header As Integer, ByVal titles As String(), ByVal rows As Double()())
-        sheet.CreateRow(header).CreateCell(0).SetCellValue(titles(0))
+    Private Shared Sub Fill(ByVal sheet As NPOI.SS.UserModel.ISheet, ByVal header As Integer, ByVal title As String, ByVal rows As Double()())
+        sheet.CreateRow(header).CreateCell(0).SetCellValue(title)
         For r = 0 To rows.Length - 1
             Dim row = sheet.CreateRow(header + 1 + r)
             For c = 0 To rows(r).Length - 1
