@@ -130,8 +130,7 @@ Public Class Form1
         Dim TextH As Single = TextHeight()
         For L = 1 To NE
             If StopFlag = True Then Exit For
-            SetLine(X(II(L)), Y(II(L)), X(JJ(L)), Y(JJ(L)))
-            SetText((X(II(L)) + X(JJ(L))) / 2, (Y(II(L)) + Y(JJ(L))) / 2, "MC", TextH, L)
+            SetElement(L, TextH, L)
         Next L
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -252,23 +251,20 @@ Public Class Form1
         Dim L, k As Integer
         Dim SMax(NE - 1) As Single
         Dim Order(NE - 1) As Integer
+        Dim SMin As Single = Single.MaxValue
         For L = 1 To NE
             SMax(L - 1) = Math.Max(SE(L, 1), SE(L, 2))
             Order(L - 1) = L
+            SMin = Math.Min(SMin, Math.Min(SE(L, 1), SE(L, 2)))
         Next L
         ' Ascending by the larger end stress, so the n highest are at the end.
         Array.Sort(SMax, Order)
-        Dim SMin As Single = SMax(NE - 1)
-        For L = 1 To NE
-            SMin = Math.Min(SMin, Math.Min(SE(L, 1), SE(L, 2)))
-        Next L
         Label17.Text = SMax(NE - 1) & "～" & SMin
         Dim TextH As Single = TextHeight()
         For k = 1 To Math.Min(n, NE)
             If StopFlag = True Then Exit For
             L = Order(NE - k)
-            SetLine(X(II(L)), Y(II(L)), X(JJ(L)), Y(JJ(L)))
-            SetText((X(II(L)) + X(JJ(L))) / 2, (Y(II(L)) + Y(JJ(L))) / 2, "MC", TextH, SMax(NE - k))
+            SetElement(L, TextH, SMax(NE - k))
         Next k
     End Sub
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -489,6 +485,13 @@ Public Class Form1
         ' The empty answer after the second point ends LINE.
         Command1 = "_LINE" + vbCr + PoiX1 + "," + PoiY1 + vbCr + PoiX2 + "," + PoiY2 + vbCr + vbCr + vbNullChar
         SendCommand(Command1)
+    End Sub
+    ''' <summary>
+    ''' Element L's line, and STR1 at its midpoint.
+    ''' </summary>
+    Private Sub SetElement(ByVal L As Integer, ByVal TextH1 As String, ByVal STR1 As String)
+        SetLine(X(II(L)), Y(II(L)), X(JJ(L)), Y(JJ(L)))
+        SetText((X(II(L)) + X(JJ(L))) / 2, (Y(II(L)) + Y(JJ(L))) / 2, "MC", TextH1, STR1)
     End Sub
     Private Sub SetText(ByVal PoiX1 As String, ByVal PoiY1 As String, ByVal TexIti1 As String, ByVal TextH1 As String, ByVal STR1 As String)
         Dim Command1 As String
