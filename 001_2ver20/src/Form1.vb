@@ -104,14 +104,14 @@ Public Class Form1
             xlApp.Workbooks.Open(OpenFileDialog1.FileName)
             xlsheet = xlApp.Worksheets(1)
             xlsheet.Application.Visible = True
+            Button2.Enabled = True
+            Button3.Enabled = True
+            Button4.Enabled = True
+            Button5.Enabled = True
+            Button6.Enabled = True
+            Button8.Enabled = True
+            Button9.Enabled = True
         End If
-        Button2.Enabled = True
-        Button3.Enabled = True
-        Button4.Enabled = True
-        Button5.Enabled = True
-        Button6.Enabled = True
-        Button8.Enabled = True
-        Button9.Enabled = True
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         '節点表示
@@ -507,7 +507,7 @@ Public Class Form1
         Dim Command1 As String
         Command1 = "_-INSERT" + vbCr + vbNullChar
         SendCommand(Command1)
-        Checkcmdline(4)
+        Checkcmdline(2)
         If Cmdstr = "挿入" Then
             MessageBox.Show("Blockが存在しません。", "メッセージ")
             StopFlag = True
@@ -685,7 +685,7 @@ Public Class Form1
                     ChildHwnd1 = GetWindow(ChildHwnd1, 5)
                     ChildHwnd1 = GetWindow(ChildHwnd1, 5)
                     ChildHwnd1 = GetWindow(ChildHwnd1, 2)
-                    GetWindowText(ChildHwnd1, strChildName, 255)
+                    GetWindowText(ChildHwnd1, strChildName, Len(strChildName) + 1)
                     If strChildName = "MountTam" Then
                         ChildHwnd = ChildHwnd1
                         Exit Function
@@ -726,7 +726,7 @@ Public Class Form1
                     ChildHwnd1 = GetWindow(ChildHwnd1, 5)
                     ChildHwnd1 = GetWindow(ChildHwnd1, 5)
                     ChildHwnd1 = GetWindow(ChildHwnd1, 5)
-                    GetWindowText(ChildHwnd1, strChildName, 255)
+                    GetWindowText(ChildHwnd1, strChildName, Len(strChildName) + 1)
                     If strChildName = "Headlands" Then
                         HeadlHwnd = ChildHwnd1
                         Exit Function
@@ -765,13 +765,13 @@ Public Class Form1
                 objCD.dwData1 = 1
                 objCD.cbData1 = BB4.Length
                 objCD.lpData1 = BB5
-                msg.Free()
                 Dim amsg As System.Runtime.InteropServices.GCHandle
                 Dim aa As Long
                 amsg = System.Runtime.InteropServices.GCHandle.Alloc(objCD, Runtime.InteropServices.GCHandleType.Pinned)
                 aa = amsg.AddrOfPinnedObject.ToInt32()
                 BB1 = SendMessage2(AcadHwnd, WM_COPYDATA, 0, aa)
                 BB2 = PostMessage(AcadHwnd, 0, 0, 0)
+                msg.Free()
                 amsg.Free()
         End Select
     End Sub

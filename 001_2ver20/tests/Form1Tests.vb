@@ -164,6 +164,18 @@ Public Class Form1Tests
     '--- the rules the jobs rest on ---
 
     <Fact>
+    Public Sub Cancelling_the_workbook_dialog_leaves_the_jobs_disabled()
+        Form = New Form1()
+        Dim dialog As FileDialog = Member("OpenFileDialog1")
+        WhileModal(Function()
+                       DirectCast(Member(dialog, GetType(FileDialog), "cancelButton"), Button).PerformClick()
+                       Return True
+                   End Function)
+        Press("Button7")
+        Assert.All({"Button2", "Button3", "Button4", "Button5", "Button6", "Button8", "Button9"}, Sub(b) Assert.False(Control(b).Enabled))
+    End Sub
+
+    <Fact>
     Public Sub Without_AutoCAD_a_display_button_says_so_and_sends_nothing()
         Environment.SetEnvironmentVariable("ACAD_DRAWING", Nothing)
         Open(PortalNodes, PortalElements, PortalSupports, PortalLoads)
