@@ -165,13 +165,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Cancelling_the_workbook_dialog_leaves_the_jobs_disabled()
-        Form = New Form1()
-        Dim dialog As FileDialog = Member("OpenFileDialog1")
-        WhileModal(Function()
-                       DirectCast(Member(dialog, GetType(FileDialog), "cancelButton"), Button).PerformClick()
-                       Return True
-                   End Function)
-        Press("Button7")
+        AnswerWorkbookDialog("cancelButton")
         Assert.All({"Button2", "Button3", "Button4", "Button5", "Button6", "Button8", "Button9"}, Sub(b) Assert.False(Control(b).Enabled))
     End Sub
 
@@ -226,11 +220,16 @@ Public Class Form1Tests
         Using stream As New FileStream(Book, FileMode.Create)
             wb.Write(stream)
         End Using
+        AnswerWorkbookDialog("openSaveButton")
+    End Sub
+
+    ' Presses Excelを開く on a new Form1 and answers its file dialog with Book and the named button.
+    Private Sub AnswerWorkbookDialog(ByVal button As String)
         Form = New Form1()
         Dim dialog As FileDialog = Member("OpenFileDialog1")
         WhileModal(Function()
                        DirectCast(Member(dialog, GetType(FileDialog), "fileNameComboBox"), ComboBox).Text = Book
-                       DirectCast(Member(dialog, GetType(FileDialog), "openSaveButton"), Button).PerformClick()
+                       DirectCast(Member(dialog, GetType(FileDialog), button), Button).PerformClick()
                        Return True
                    End Function)
         Press("Button7")
