@@ -339,7 +339,7 @@ Public Class Form1
         Dim Bool1 As Boolean
         ' EnumWindows returns True only if every callback returned True, that is, when no matching
         ' window was found.
-        Bool1 = EnumWindows(AddressOf GetTopRevelHwnd, 0)
+        Bool1 = EnumWindows(AddressOf GetTopLevelHwnd, 0)
         If Bool1 Then
             MsgBox("AUTOCADを取得できません。AUTOCADを開いて再度実行してください。")
             Exit Sub
@@ -632,26 +632,25 @@ Public Class Form1
             objCom = Nothing
         End Try
     End Sub
-    Public Function GetTopRevelHwnd(ByVal hwnd As Integer, ByVal lparam As Integer) As Boolean
+    Public Function GetTopLevelHwnd(ByVal hwnd As Integer, ByVal lparam As Integer) As Boolean
         Dim strClass As String
-        Dim strCaption As String
-        Dim strClassName As String = Space(255)
+        Dim strClassHead As String
         Dim strWindowText As String = Space(255)
-        Dim lngLen As Integer
+        Dim strClassName As String = Space(255)
+        Dim lngPos As Integer
         AcadHwnd = 0
-        ' strClassName receives the caption and strWindowText receives the class name.
-        GetWindowText(hwnd, strClassName, 255)
-        GetClassName(hwnd, strWindowText, 255)
-        If strClassName.Substring(0, 8) = "AutoCAD " Then
-            lngLen = strWindowText.IndexOf("4")
-            If lngLen <> -1 Then
-                strClass = strWindowText.Substring(lngLen, 8)
-                strCaption = strWindowText.Substring(0, 4)
-                strWindowText = strCaption & strClass
+        GetWindowText(hwnd, strWindowText, 255)
+        GetClassName(hwnd, strClassName, 255)
+        If strWindowText.Substring(0, 8) = "AutoCAD " Then
+            lngPos = strClassName.IndexOf("4")
+            If lngPos <> -1 Then
+                strClass = strClassName.Substring(lngPos, 8)
+                strClassHead = strClassName.Substring(0, 4)
+                strClassName = strClassHead & strClass
                 ' Class names are matched on their first four characters plus the eight characters
                 ' starting at the first "4". For a class "Afx:400000:8:...", IndexOf("4") is 4 and
                 ' Substring(4, 8) is "400000:8", so the joined text is "Afx:400000:8".
-                If strWindowText = "Afx:400000:8" Then
+                If strClassName = "Afx:400000:8" Then
                     AcadHwnd = hwnd
                     ' Exit Function returns False, which stops EnumWindows. Returning True
                     ' continues the search.
@@ -659,25 +658,25 @@ Public Class Form1
                 End If
             End If
         End If
-        GetTopRevelHwnd = True
+        GetTopLevelHwnd = True
     End Function
     Public Function GetChildHwnd(ByVal hwnd As Integer, ByVal lparam As Integer) As Boolean
         Dim strClass As String
-        Dim strCaption As String
-        Dim strClassName As String = Space(255)
+        Dim strClassHead As String
         Dim strWindowText As String = Space(255)
+        Dim strClassName As String = Space(255)
         Dim strChildName As String = Space(8)
-        Dim lngLen As Integer
+        Dim lngPos As Integer
         Dim ChildHwnd1 As Integer
-        GetWindowText(hwnd, strClassName, 255)
-        GetClassName(hwnd, strWindowText, 255)
-        If strClassName.Substring(0, 8) = "AutoCAD " Then
-            lngLen = strWindowText.IndexOf("4")
-            If lngLen <> -1 Then
-                strClass = strWindowText.Substring(lngLen, 8)
-                strCaption = strWindowText.Substring(0, 4)
-                strWindowText = strCaption & strClass
-                If strWindowText = "Afx:400000:b" Then
+        GetWindowText(hwnd, strWindowText, 255)
+        GetClassName(hwnd, strClassName, 255)
+        If strWindowText.Substring(0, 8) = "AutoCAD " Then
+            lngPos = strClassName.IndexOf("4")
+            If lngPos <> -1 Then
+                strClass = strClassName.Substring(lngPos, 8)
+                strClassHead = strClassName.Substring(0, 4)
+                strClassName = strClassHead & strClass
+                If strClassName = "Afx:400000:b" Then
                     ChildHwnd1 = hwnd
                     ' GetWindow code 5 moves to the first child and code 2 moves to the next
                     ' sibling.
@@ -707,21 +706,21 @@ Public Class Form1
     End Function
     Public Function GetHeadlHwnd(ByVal hwnd As Integer, ByVal lparam As Integer) As Boolean
         Dim strClass As String
-        Dim strCaption As String
-        Dim strClassName As String = Space(255)
+        Dim strClassHead As String
         Dim strWindowText As String = Space(255)
+        Dim strClassName As String = Space(255)
         Dim strChildName As String = Space(9)
-        Dim lngLen As Integer
+        Dim lngPos As Integer
         Dim ChildHwnd1 As Integer
-        GetWindowText(hwnd, strClassName, 255)
-        GetClassName(hwnd, strWindowText, 255)
-        If strClassName.Substring(0, 8) = "AutoCAD " Then
-            lngLen = strWindowText.IndexOf("4")
-            If lngLen <> -1 Then
-                strClass = strWindowText.Substring(lngLen, 8)
-                strCaption = strWindowText.Substring(0, 4)
-                strWindowText = strCaption & strClass
-                If strWindowText = "Afx:400000:b" Then
+        GetWindowText(hwnd, strWindowText, 255)
+        GetClassName(hwnd, strClassName, 255)
+        If strWindowText.Substring(0, 8) = "AutoCAD " Then
+            lngPos = strClassName.IndexOf("4")
+            If lngPos <> -1 Then
+                strClass = strClassName.Substring(lngPos, 8)
+                strClassHead = strClassName.Substring(0, 4)
+                strClassName = strClassHead & strClass
+                If strClassName = "Afx:400000:b" Then
                     ChildHwnd1 = hwnd
                     ChildHwnd1 = GetWindow(ChildHwnd1, 5)
                     ChildHwnd1 = GetWindow(ChildHwnd1, 5)
