@@ -336,15 +336,13 @@ Public Class Form1
         MessageBox.Show("ダイナミック入力機能のあるAutoCADは、これをOFFにしてください。", "確認")
     End Sub
     Private Sub AutoOpenchk()
-        Dim Bool1 As Boolean
         ' EnumWindows returns True only if every callback returned True, that is, when no matching
         ' window was found.
-        Bool1 = EnumWindows(AddressOf GetTopLevelHwnd, 0)
-        If Bool1 Then
+        If EnumWindows(AddressOf GetTopLevelHwnd, 0) Then
             MsgBox("AUTOCADを取得できません。AUTOCADを開いて再度実行してください。")
             Exit Sub
         End If
-        Bool1 = EnumWindows(AddressOf GetHeadlHwnd, 0)
+        EnumWindows(AddressOf GetHeadlHwnd, 0)
         Checkcmdline(5)
         ' The command line must start with "ｺﾏﾝﾄﾞ" before any command is sent; otherwise StopFlag
         ' is set.
@@ -372,9 +370,8 @@ Public Class Form1
         N = 3 * NP       '全体剛性方程式の元数。NP:節点数
         ' ReDim without Preserve zero-fills, so values from a previous read do not carry over.
         ReDim X(NP), Y(NP), TU(N), TF(N), IFIX(N)
-        Dim i, idim As Integer
-        idim = NP
-        For i = 1 To idim
+        Dim i As Integer
+        For i = 1 To NP
             X(i) = xlsheet.Cells(i + 11, 2).Value
             Y(i) = xlsheet.Cells(i + 11, 3).Value
         Next i
@@ -392,8 +389,7 @@ Public Class Form1
         Label9.Text = NM
 
         ReDim EE(NM), AA(NM), AI(NM), DZ(NM)
-        idim = NM
-        For i = 1 To idim
+        For i = 1 To NM
             EE(i) = xlsheet.Cells(i + 3, 3).Value
             AA(i) = xlsheet.Cells(i + 3, 4).Value
             AI(i) = xlsheet.Cells(i + 3, 5).Value
@@ -536,10 +532,9 @@ Public Class Form1
     Dim Cmdstr As String
     Public HeadlHwnd As Integer
     Public Function GetHistory() As Boolean
-        Dim BB1 As Integer
         HisLength = SendMessage(ChildHwnd, WM_GETTEXTLENGTH, 0, 0)
         History = Space(HisLength + 2)
-        BB1 = SendMessage(ChildHwnd, WM_GETTEXT, Len(History), History)
+        SendMessage(ChildHwnd, WM_GETTEXT, Len(History), History)
     End Function
     ''' <summary>
     ''' Runs on myThread and touches no control: takes points until Form2's 終了 stops GetPoint.
@@ -603,7 +598,7 @@ Public Class Form1
                         xlApp.ActiveCell.Offset(0, 2).Value = Z1
                         xlApp.ActiveCell.Offset(1, 0).Activate()
                     End With
-                    SendCommand("" + Chr(27) + "_id" + vbCr + vbNullChar)
+                    SendCommand(Chr(27) + "_id" + vbCr + vbNullChar)
                     GetPoint = True
                 End If
             End If
@@ -695,10 +690,10 @@ Public Class Form1
         GetChildHwnd = True
     End Function
     Public Function Checkcmdline(ByVal LineLen As Integer)
-        Dim BB1, BB2 As Integer
-        BB2 = SendMessage(HeadlHwnd, WM_GETTEXTLENGTH, 0, 0)
-        Cmdstr = Space(BB2 + 1)
-        BB1 = SendMessage(HeadlHwnd, WM_GETTEXT, Len(Cmdstr) + 1, Cmdstr)
+        Dim CmdLength As Integer
+        CmdLength = SendMessage(HeadlHwnd, WM_GETTEXTLENGTH, 0, 0)
+        Cmdstr = Space(CmdLength + 1)
+        SendMessage(HeadlHwnd, WM_GETTEXT, Len(Cmdstr) + 1, Cmdstr)
         ' vbNarrow turns full-width katakana into half-width, which is why callers compare against
         ' half-width strings such as "ｺﾏﾝﾄﾞ". Only the first LineLen characters are kept.
         Cmdstr = StrConv(Cmdstr, vbNarrow)
@@ -736,40 +731,33 @@ Public Class Form1
         GetHeadlHwnd = True
     End Function
     Sub SendCommand(ByVal strMsg As String)
-        Dim BB1, BB2 As Integer
-        Dim BB4() As Byte
+        Dim MsgBytes() As Byte
         Select Case Radb
             Case 1
                 Dim objCD As New COPYDATA
-                Dim kankan11 As Integer
                 objCD.dwData = 1
                 ' SendMessageA passes lpData as an ANSI string, so the length is its byte count in
                 ' code page 932. This count includes the trailing vbNullChar that every caller
                 ' appends. For example, SetElev("5") sends 13 characters as 13 bytes.
                 objCD.cbData = ShiftJISLen(strMsg)
                 objCD.lpData = strMsg
-                BB1 = SendMessage1(AcadHwnd, WM_COPYDATA, 0, objCD)
+                SendMessage1(AcadHwnd, WM_COPYDATA, 0, objCD)
                 ' Message 0 is WM_NULL, posted after each command.
-                BB2 = PostMessage(AcadHwnd, 0, 0, 0)
+                PostMessage(AcadHwnd, 0, 0, 0)
             Case 2
                 ' Here the text goes as UTF-16 at two bytes per character, so the same
                 ' SetElev("5") command is 26 bytes.
-                BB4 = System.Text.Encoding.GetEncoding("unicode").GetBytes(strMsg)
-                Dim BB5 As Integer
+                MsgBytes = System.Text.Encoding.GetEncoding("unicode").GetBytes(strMsg)
                 Dim objCD As New COPYDATA1
-                Dim kankan11 As Integer
                 Dim msg As System.Runtime.InteropServices.GCHandle
-                msg = System.Runtime.InteropServices.GCHandle.Alloc(BB4, Runtime.InteropServices.GCHandleType.Pinned)
-                BB5 = msg.AddrOfPinnedObject.ToInt32()
+                msg = System.Runtime.InteropServices.GCHandle.Alloc(MsgBytes, Runtime.InteropServices.GCHandleType.Pinned)
                 objCD.dwData1 = 1
-                objCD.cbData1 = BB4.Length
-                objCD.lpData1 = BB5
+                objCD.cbData1 = MsgBytes.Length
+                objCD.lpData1 = msg.AddrOfPinnedObject.ToInt32()
                 Dim amsg As System.Runtime.InteropServices.GCHandle
-                Dim aa As Long
                 amsg = System.Runtime.InteropServices.GCHandle.Alloc(objCD, Runtime.InteropServices.GCHandleType.Pinned)
-                aa = amsg.AddrOfPinnedObject.ToInt32()
-                BB1 = SendMessage2(AcadHwnd, WM_COPYDATA, 0, aa)
-                BB2 = PostMessage(AcadHwnd, 0, 0, 0)
+                SendMessage2(AcadHwnd, WM_COPYDATA, 0, amsg.AddrOfPinnedObject.ToInt32())
+                PostMessage(AcadHwnd, 0, 0, 0)
                 msg.Free()
                 amsg.Free()
         End Select
