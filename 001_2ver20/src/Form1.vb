@@ -742,8 +742,8 @@ Public Class Form1
                 objCD.cbData = ShiftJISLen(strMsg)
                 objCD.lpData = strMsg
                 SendMessage1(AcadHwnd, WM_COPYDATA, 0, objCD)
-                ' Message 0 is WM_NULL, posted after each command.
-                PostMessage(AcadHwnd, 0, 0, 0)
+                ' WM_NULL is posted after each command.
+                PostMessage(AcadHwnd, WM_NULL, 0, 0)
             Case 2
                 ' Here the text goes as UTF-16 at two bytes per character, so the same
                 ' SetElev("5") command is 26 bytes.
@@ -757,7 +757,7 @@ Public Class Form1
                 Dim amsg As System.Runtime.InteropServices.GCHandle
                 amsg = System.Runtime.InteropServices.GCHandle.Alloc(objCD, Runtime.InteropServices.GCHandleType.Pinned)
                 SendMessage2(AcadHwnd, WM_COPYDATA, 0, amsg.AddrOfPinnedObject.ToInt32())
-                PostMessage(AcadHwnd, 0, 0, 0)
+                PostMessage(AcadHwnd, WM_NULL, 0, 0)
                 msg.Free()
                 amsg.Free()
         End Select
