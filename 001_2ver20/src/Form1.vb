@@ -550,42 +550,37 @@ Public Class Form1
     ''' cell then moves down one row, and Esc plus "_id" starts the next pick.
     ''' </summary>
     Public Function GetPoint(ByRef X1 As Double, ByRef Y1 As Double, ByRef Z1 As Double) As Boolean
-        Dim Comma As Integer
-        Dim kankanN As Integer
+        Dim EndCode As Integer
         Dim CmdString As String
         Do
             System.Threading.Thread.Sleep(100)
             GetHistory()
-            Dim Kan11 As Integer
-            Kan11 = History.LastIndexOf("X")
-            Dim Kan12 As Integer
-            Dim Kan13 As Integer
-            Dim Kan14 As Integer
-            Dim Kan21 As Integer
-            Kan21 = History.LastIndexOf("Y")
-            Dim Kan22 As Integer
-            Dim Kan31 As Integer
-            Kan31 = History.LastIndexOf("Z")
-            Dim Kan32 As Integer
-            Dim kankan4 As String
-            If Kan11 <> -1 And Kan21 <> -1 And Kan31 <> -1 Then
+            Dim XPos As Integer
+            XPos = History.LastIndexOf("X")
+            Dim XDot As Integer
+            Dim YPos As Integer
+            YPos = History.LastIndexOf("Y")
+            Dim YDot As Integer
+            Dim ZPos As Integer
+            ZPos = History.LastIndexOf("Z")
+            Dim ZDot As Integer
+            If XPos <> -1 And YPos <> -1 And ZPos <> -1 Then
                 ' The four characters starting seven before the last "X" must be the prompt
                 ' "点を指定".
-                CmdString = History.Substring(Kan11 - 7, 4)
-                Kan12 = History.IndexOf(".", Kan11)
-                Kan22 = History.IndexOf(".", Kan21)
-                Kan32 = History.IndexOf(".", Kan31)
+                CmdString = History.Substring(XPos - 7, 4)
+                XDot = History.IndexOf(".", XPos)
+                YDot = History.IndexOf(".", YPos)
+                ZDot = History.IndexOf(".", ZPos)
                 ' The reading is taken only if the character nine places after the decimal point
                 ' of Z is Chr(0).
-                kankan4 = History.Substring(Kan32 + 9, 1)
-                kankanN = Asc(kankan4)
-                If Kan11 <> XP1 And CmdString = "点を指定" And kankanN = 0 Then
+                EndCode = Asc(History.Substring(ZDot + 9, 1))
+                If XPos <> XP1 And CmdString = "点を指定" And EndCode = 0 Then
                     ' Each value starts four characters after its letter and runs to Ketasu digits
                     ' past the decimal point. For "X = 12.3456" at index k, the point is at k+6
                     ' and the length is 3+Ketasu, so Ketasu = 4 yields "12.3456".
-                    X1 = History.Substring(Kan11 + 4, Kan12 - Kan11 - 3 + Ketasu)
-                    Y1 = History.Substring(Kan21 + 4, Kan22 - Kan21 - 3 + Ketasu)
-                    Z1 = History.Substring(Kan31 + 4, Kan32 - Kan31 - 3 + Ketasu)
+                    X1 = History.Substring(XPos + 4, XDot - XPos - 3 + Ketasu)
+                    Y1 = History.Substring(YPos + 4, YDot - YPos - 3 + Ketasu)
+                    Z1 = History.Substring(ZPos + 4, ZDot - ZPos - 3 + Ketasu)
                     Try
                         xlsheet = xlApp.Worksheets(1)
                     Catch
