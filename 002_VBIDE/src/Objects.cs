@@ -11,7 +11,7 @@ namespace VBIDE
     /// </summary>
     [Guid("CFF0F875-F7AA-4E47-A7C7-6E084887E6EF")]
     [ComImport()]
-    [InterfaceType(((short)(0)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsDual)]
     public interface Reference
     {
     }
@@ -21,7 +21,7 @@ namespace VBIDE
     /// </summary>
     [Guid("D18B7DDB-48CC-4FA0-B77C-3F218478F6E3")]
     [ComImport()]
-    [InterfaceType(((short)(0)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsDual)]
     public interface VBComponent
     {
     }
@@ -31,7 +31,7 @@ namespace VBIDE
     /// </summary>
     [Guid("3CD6A746-11A1-4109-83D7-7C220EF0C3B1")]
     [ComImport()]
-    [InterfaceType(((short)(0)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsDual)]
     public interface VBProject
     {
     }

@@ -12,10 +12,10 @@ namespace VBIDE
     /// <summary>
     /// Event interface for the collection of References
     /// </summary>
-    [TypeLibType(((System.Int16)(4240)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [Guid("CDDE3804-2064-11CF-867F-00AA005FF34A")]
     [ComImport()]
-    [InterfaceType(((short)(2)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("ItemAdded")]
     public interface _dispReferences_Events
     {
@@ -39,10 +39,10 @@ namespace VBIDE
     /// <summary>
     /// Events set in the Components collection for a project
     /// </summary>
-    [TypeLibType(((System.Int16)(4096)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [Guid("0002E116-0000-0000-C000-000000000046")]
     [ComImport()]
-    [InterfaceType(((short)(2)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _dispVBComponentsEvents
     {
 
@@ -77,10 +77,10 @@ namespace VBIDE
     /// <summary>
     /// Events for VBProjects Collection
     /// </summary>
-    [TypeLibType(((System.Int16)(4096)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [Guid("0002E103-0000-0000-C000-000000000046")]
     [ComImport()]
-    [InterfaceType(((short)(2)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _dispVBProjectsEvents
     {
 
@@ -110,7 +110,7 @@ namespace VBIDE
     /// <summary>
     /// Represent the types of files you can work with in VBProjects
     /// </summary>
-    [TypeLibType(((System.Int16)(16)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [Guid("06A03650-2369-11CE-BFDC-08002B2B8CDA")]
     public enum vbextFileTypes
     {
